@@ -3,6 +3,11 @@ Partial Public Class [Global]
 
 #Region " Component Designer generated code "
 
+    'This call is required by the Component Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
     Public Sub New()
         MyBase.New()
 

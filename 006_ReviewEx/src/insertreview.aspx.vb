@@ -44,7 +44,7 @@ Public Class InsertReview
         'Current Directory.  That works really well for end users of the
         'component, but it kills designer mode support in this application
         'So we set the path explicitly
-        vote.XMLPath = "C:\"
+        vote.XMLPath = "C:\norlator\vsm\ASP.NET_Component\ReviewerCtrl"
 
         ' A rating must be selected first, because SelectedItem is Nothing when none is. Its Value
         ' must also be numeric text for CInt to convert.
