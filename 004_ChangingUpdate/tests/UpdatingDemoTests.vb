@@ -1,19 +1,8 @@
-' The program opens pubs.db in the current directory, so each test works in a new folder with a
-' fresh pubs.db made from the shipped script; the tests of this class run one after another.
 Public Class UpdatingDemoTests
-    Private ReadOnly _pubs As SqliteConnection
-
-    Public Sub New()
-        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(folder)
-        Directory.SetCurrentDirectory(folder)
-        _pubs = New SqliteConnection("Data Source=" & Path.Combine(folder, "pubs.db"))
-        _pubs.Open()
-        Call New SqliteCommand(File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "pubs.sql")), _pubs).ExecuteNonQuery()
-    End Sub
+    Inherits PubsTest
 
     Private Function Names() As String
-        Return Convert.ToString(New SqliteCommand("select group_concat(au_lname || ' ' || au_fname, ', ') from authors", _pubs).ExecuteScalar())
+        Return Query("select group_concat(au_lname || ' ' || au_fname, ', ') from authors")
     End Function
 
     <Fact>
