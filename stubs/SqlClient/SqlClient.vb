@@ -82,15 +82,6 @@ Public Class SqlRowUpdatingEventArgs
     Public Sub New(ByVal row As DataRow, ByVal command As IDbCommand, ByVal statementType As StatementType, ByVal tableMapping As DataTableMapping)
         MyBase.New(row, command, statementType, tableMapping)
     End Sub
-
-    Public Shadows Property Command() As SqlCommand
-        Get
-            Return MyBase.Command
-        End Get
-        Set(ByVal Value As SqlCommand)
-            MyBase.Command = Value
-        End Set
-    End Property
 End Class
 
 Public Class SqlDataAdapter
@@ -105,24 +96,6 @@ Public Class SqlDataAdapter
     Public Sub New(ByVal selectText As String, ByVal connectionString As String)
         Me.New(New SqlCommand(selectText, New SqlConnection(connectionString), Nothing))
     End Sub
-
-    Public Shadows Property SelectCommand() As SqlCommand
-        Get
-            Return MyBase.SelectCommand
-        End Get
-        Set(ByVal Value As SqlCommand)
-            MyBase.SelectCommand = Value
-        End Set
-    End Property
-
-    Public Shadows Property UpdateCommand() As SqlCommand
-        Get
-            Return MyBase.UpdateCommand
-        End Get
-        Set(ByVal Value As SqlCommand)
-            MyBase.UpdateCommand = Value
-        End Set
-    End Property
 
     Protected Overrides Function CreateRowUpdatingEvent(ByVal dataRow As DataRow, ByVal command As IDbCommand, ByVal statementType As StatementType, ByVal tableMapping As DataTableMapping) As RowUpdatingEventArgs
         Return New SqlRowUpdatingEventArgs(dataRow, command, statementType, tableMapping)
