@@ -64,6 +64,9 @@ Public Class Vote
             m_dsReviews.WriteXml(strXMLPath)
 
         Catch ex As Exception
+            ' A file that cannot be read or written means the review was not saved; the caller
+            ' must learn that.
+            Throw
         End Try
 
     End Sub

@@ -39,6 +39,12 @@ Public Class ReviewTests
     End Sub
 
     <Fact>
+    Public Sub InsertReviewReportsAFileItCannotRead()
+        File.WriteAllText(Path.Combine(_folder, "1.xml"), "not xml")
+        Assert.ThrowsAny(Of Exception)(Sub() Insert(1, "Ann", "Solid", 4))
+    End Sub
+
+    <Fact>
     Public Sub TheIdAfterTenIsEleven()
         For i As Integer = 1 To 11
             Insert(1, "A" & i, "R", 3)

@@ -104,7 +104,8 @@ Public Class ImageBar
 
         iHt = _ImageList.ImageSize.Height
         ' Integer division maps y to a row. With 16-pixel rows, y = 40 gives 39 \ 16 = 2.
-        _ImageIndex = (e.Y - 1) \ iHt
+        ' The bottom border pixel falls past the last row, so it counts as the last row.
+        _ImageIndex = Math.Min((e.Y - 1) \ iHt, _ImageList.Images.Count - 1)
         Invalidate()
     End Sub
 

@@ -182,6 +182,8 @@ Public Class ImageButton
             End Select
             ' Drawn at 1,1 so the image sits inside the frame.
             g.DrawImage(imageDraw, 1, 1, imageDraw.Width, imageDraw.Height)
+            ' The image list hands out a new bitmap on each read, so it is released once drawn.
+            imageDraw.Dispose()
         Catch ex As Exception
             ' fail silently if invalid indexes are set
         End Try

@@ -30,6 +30,11 @@ Public Class ImageButtonEditor
 
             ' Code to create the drop down list portion of 
             ' the editor
+            ' The last edit's drop-down is unhooked and released first.
+            If Not IsNothing(_ImageBar) Then
+                RemoveHandler _ImageBar.IndexChanged, AddressOf ValueChanged
+                _ImageBar.Dispose()
+            End If
             _ImageBar = New ImageBar
 
             AddHandler _ImageBar.IndexChanged, AddressOf ValueChanged
