@@ -50,9 +50,9 @@ Public Class Vote
 
                 ' Row 0 of the descending view holds the largest ID, so adding one gives the next:
                 ' 7 becomes 8.
-                rw.ID_REVIEW = CStr(CInt(m_dsReviews.REVIEW.DefaultView(0)(0) + 1))
+                rw.ID_REVIEW = CInt(m_dsReviews.REVIEW.DefaultView(0)(0) + 1)
             Else
-                rw.ID_REVIEW = CStr(1)
+                rw.ID_REVIEW = 1
             End If
 
             rw.AUTHOR = Author
