@@ -156,7 +156,7 @@ Public Class ImageButton
         MyBase.OnPaint(e)
 
         Dim ACTIVESTATE As MouseButtonStates
-        Dim b1 As Pen
+        Dim framePen As Pen
         Dim r As Rectangle
         Dim w As Integer
         ' A missing ImageList or an out-of-range index throws here. The image is then skipped, but
@@ -203,14 +203,14 @@ Public Class ImageButton
         Else
             w = 1
         End If
-        b1 = New Pen(c, w)
+        framePen = New Pen(c, w)
 
         ' DrawRectangle covers Width+1 pixels, so subtracting w keeps the outline inside the
         ' control. For an 18x18 button with w=1 this is 0,0,17,17.
         r = New Rectangle(w - 1, w - 1, Size.Width - w, Size.Height - w)
-        g.DrawRectangle(b1, r)
+        g.DrawRectangle(framePen, r)
 
-        b1.Dispose()
+        framePen.Dispose()
 
     End Sub
 

@@ -39,17 +39,17 @@ Public Class ImageButtonEditor
 
             AddHandler _ImageBar.IndexChanged, AddressOf ValueChanged
 
-            Dim _ImageButton As ImageButton
-            _ImageButton = CType(context.Instance, ImageButton)
-            _ImageBar.ImageList = _ImageButton.ImageList
+            Dim button As ImageButton
+            button = CType(context.Instance, ImageButton)
+            _ImageBar.ImageList = button.ImageList
 
-            Select Case CType(context.PropertyDescriptor, MemberDescriptor).Name
+            Select Case context.PropertyDescriptor.Name
                 Case "HoverImageIndex"
-                    _ImageBar.ImageIndex = _ImageButton.HoverImageIndex
+                    _ImageBar.ImageIndex = button.HoverImageIndex
                 Case "DownImageIndex"
-                    _ImageBar.ImageIndex = _ImageButton.DownImageIndex
+                    _ImageBar.ImageIndex = button.DownImageIndex
                 Case "UpImageIndex"
-                    _ImageBar.ImageIndex = _ImageButton.UpImageIndex
+                    _ImageBar.ImageIndex = button.UpImageIndex
             End Select
 
             ' The initial selection comes from the value passed in, which replaces any index set
