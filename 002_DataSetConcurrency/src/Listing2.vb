@@ -20,7 +20,7 @@ Public Class Listing2
         "update simple_with_ts" _
         & " set name = @newname, age = @newage" _
         & " where simpleid = @oldid and ts = @oldts"
-        Dim parm(4) As SqlParameter
+        Dim parm(3) As SqlParameter
 
         parm(0) = New SqlParameter( _
                 "@newname", SqlDbType.VarChar, 20)
