@@ -1,6 +1,6 @@
 Module Module1
     Sub Main()
-        Dim c As Object
+        Dim c As UpdatingDemo
         c = New UpdatingDemo
         c.instanceMain()
 
@@ -19,14 +19,14 @@ Class UpdatingDemo
 
         'used to find out where to insert (split) 
         Dim changepat As New System.Text.RegularExpressions.Regex(" AND \x28\x28")
-        Dim param_count As Integer
+        Dim segment_param_count As Integer
 
         ' Insert and delete commands pass through unchanged.
         If e.StatementType = StatementType.Update Then
             If e.Command Is Nothing Then Exit Sub
 
             Dim tokens As String()
-            Dim where_commandset As Object
+            Dim where_commandset As System.Text.StringBuilder
 
             where_commandset = New System.Text.StringBuilder
 
@@ -50,16 +50,16 @@ Class UpdatingDemo
                 Dim sub_tokens As String()
                 sub_tokens = tokens(i).Split(" ")
 
-                param_count = count_parms(tokens(i))
+                segment_param_count = count_parms(tokens(i))
                 ' The segment starts with the column name, so its original and current values are
                 ' compared as text to decide whether the segment stays in the where clause.
                 If e.Row(sub_tokens(0), Data.DataRowVersion.Original).ToString <> e.Row(sub_tokens(0), Data.DataRowVersion.Current).ToString Then
                     where_commandset.Append(" AND ((")
                     where_commandset.Append(tokens(i))
-                    paramcount += param_count
+                    paramcount += segment_param_count
                 Else
                     'remove excess parameters
-                    For j As Integer = 0 To param_count - 1
+                    For j As Integer = 0 To segment_param_count - 1
                         ' Kept parameters come first, so this segment's parameters always sit at
                         ' index paramcount; each removal shifts the next one into that slot.
                         e.Command.Parameters.RemoveAt(paramcount)
@@ -86,13 +86,13 @@ Class UpdatingDemo
     End Sub
 
     Shared Function count_parms(ByVal ins As String) As Integer
-        Dim tlc As String()
+        Dim pieces As String()
 
         'counts parameters not contained as field names..
-        tlc = ins.Split("@"c)
+        pieces = ins.Split("@"c)
         ' Splitting on "@" yields one more piece than there are markers: "x = @p1 OR @p2" gives 3
         ' pieces, so 2 parameters.
-        Return tlc.Length - 1
+        Return pieces.Length - 1
     End Function
 
     Shared Sub PrintEventArgs(ByVal args As SqlClient.SqlRowUpdatingEventArgs)
@@ -112,8 +112,8 @@ Class UpdatingDemo
                               "uid=sa;" & _
                               "database=pubs")
         Dim newds As DataSet
-        Dim w
-        w = New SqlClient.SqlCommandBuilder(adapter)
+        Dim builder As SqlClient.SqlCommandBuilder
+        builder = New SqlClient.SqlCommandBuilder(adapter)
         AddHandler adapter.RowUpdating, _
                       New SqlClient.SqlRowUpdatingEventHandler(AddressOf MyUpdateHandler)
 
